@@ -44,6 +44,7 @@ Partial Class FrmMain
         Me.pnlDiagnostics = New System.Windows.Forms.Panel
         Me.pnlTrace = New System.Windows.Forms.Panel
         Me.btnCopy = New System.Windows.Forms.Button
+        Me.btnTrace = New System.Windows.Forms.Button
         Me.rtbRED = New System.Windows.Forms.RichTextBox
         Me.Panel4 = New System.Windows.Forms.Panel
         Me.tbHost = New System.Windows.Forms.TextBox
@@ -174,6 +175,7 @@ Partial Class FrmMain
         'pnlTrace
         '
         Me.pnlTrace.Controls.Add(Me.btnCopy)
+        Me.pnlTrace.Controls.Add(Me.btnTrace)
         Me.pnlTrace.Controls.Add(Me.rtbRED)
         Me.pnlTrace.Controls.Add(Me.Panel4)
         Me.pnlTrace.Controls.Add(Me.Label3)
@@ -192,6 +194,16 @@ Partial Class FrmMain
         Me.btnCopy.TabIndex = 13
         Me.btnCopy.Text = "Copy to Clipboard"
         Me.btnCopy.UseVisualStyleBackColor = True
+        '
+        'btnTrace
+        '
+        Me.btnTrace.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.btnTrace.Location = New System.Drawing.Point(144, 119)
+        Me.btnTrace.Name = "btnTrace"
+        Me.btnTrace.Size = New System.Drawing.Size(104, 21)
+        Me.btnTrace.TabIndex = 14
+        Me.btnTrace.Text = "Connection Test"
+        Me.btnTrace.UseVisualStyleBackColor = True
         '
         'rtbRED
         '
@@ -329,5 +341,6 @@ Partial Class FrmMain
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents rtbRED As System.Windows.Forms.RichTextBox
     Friend WithEvents btnCopy As System.Windows.Forms.Button
+    Friend WithEvents btnTrace As System.Windows.Forms.Button
 
 End Class

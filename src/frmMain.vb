@@ -26,7 +26,7 @@ Public Class FrmMain
     Public Sub Listen(Optional ByVal Port As Integer = 67)
         Dim d As New DHCP
         Try
-            client = New UdpClient(Port)
+            Dim client As New UdpClient(Port)
             receivePoint = New System.Net.IPEndPoint(System.Net.IPAddress.Any, 0)
             ' Any receive error, such as the socket closing, ends the loop without a message; only
             ' a failure to open the port is shown.
@@ -415,7 +415,7 @@ Public Class FrmMain
         MsgBox("This application can be used to detect the MAC address of Privonor RED devices. It does this by listening for DHCP requests made by the device, after it powers on. If your RED has previously been configured with a static IP, it may be necessary to connect to its WAN port directly, using a crossover cable. When it fails to contact its parent ASG using its current address settings, it will eventually fall back to using DHCP." & vbNewLine & "Written by Sam Porter (sporter@mail.example)" & vbNewLine & "Version " & Application.ProductVersion, MsgBoxStyle.Information, "About RedAlert")
     End Sub
 
-    Private Sub btnTrace_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnTrace_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTrace.Click
         ' On the first click, or after the window was closed and disposed, Show throws and a new
         ' window is made.
         Try
@@ -446,6 +446,7 @@ Public Class FrmMain
             rtbRED.AppendText("Resolved host: " & red.HostName & " (" & red.AddressList(0).ToString & ")" & vbNewLine)
 
         Catch ex As Exception
+            red = Nothing
             rtbRED.SelectionColor = Color.Red
             rtbRED.AppendText("Unable to resolve hostname." & vbNewLine)
         End Try
