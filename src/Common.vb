@@ -221,7 +221,7 @@ Public Module Common
     End Function
 
     Public Function SubnetLastIP(ByVal IP As String, Optional ByVal Mask As String = "255.255.255.0") As Byte()
-        Dim ByIP As Byte() = SubnetNetwork(IP, "255.255.255.0")
+        Dim ByIP As Byte() = SubnetNetwork(IP, Mask)
         Dim ByMask As Byte() = IPtoByte(Mask)
         Dim ByBcast As Byte() = New Byte(3) {}
 

@@ -25,25 +25,31 @@ Public Class DhcpTests
     <Fact>
     Public Sub DhcpPacketsOnPorts67And68ShowRedRows()
         UI.Run(Sub()
-                   Dim main As FrmMain = MainWindow
-                   Send(67, "00:1B:21:01:00:01") ' not a RED
-                   Send(67, "00:1A:8C:10:00:02") ' an ASG, without AllAsgs
-                   Send(67, "00:1A:8C:01:00:03")
-                   Assert.True(WaitFor(Function() Rows(main, "00:1A:8C:01:00:03").Count = 1))
-                   Assert.Empty(Rows(main, "00:1B:21:01:00:01"))
-                   Assert.Empty(Rows(main, "00:1A:8C:10:00:02"))
+                   Dim main As FrmMain = LoadedWithFiles()
+                   ' The listeners bind as the window loads; a client repeats its request until heard.
+                   Assert.True(WaitFor(Function()
+                                           Send(67, "00:1A:8C:01:00:03")
+                                           Return Rows(main, "00:1A:8C:01:00:03").Count = 1
+                                       End Function))
                    Dim row As DetectedDevice = Rows(main, "00:1A:8C:01:00:03")(0)
                    Assert.Equal("RED 10", row.Device)
                    Assert.Equal("0.0.0.0", row.IP)
 
                    ' A server's offer to the same MAC gives the row its address.
-                   Send(68, "00:1A:8C:01:00:03", "10.1.2.3")
-                   Assert.True(WaitFor(Function() row.IP = "10.1.2.3"))
+                   Assert.True(WaitFor(Function()
+                                           Send(68, "00:1A:8C:01:00:03", "10.1.2.3")
+                                           Return row.IP = "10.1.2.3"
+                                       End Function))
                    Assert.Single(Rows(main, "00:1A:8C:01:00:03"))
 
-                   ' Port 67 is still heard once both listeners run.
+                   ' Port 67 is still heard once both listeners run; what is not a RED gives no row.
+                   Send(67, "00:1B:21:01:00:01")
+                   Send(67, "00:1A:8C:10:00:02") ' an ASG, without AllAsgs
                    Send(67, "00:1A:8C:02:00:04")
                    Assert.True(WaitFor(Function() Rows(main, "00:1A:8C:02:00:04").Count = 1))
+                   Assert.Empty(Rows(main, "00:1B:21:01:00:01"))
+                   Assert.Empty(Rows(main, "00:1A:8C:10:00:02"))
+                   main.Close()
                End Sub)
     End Sub
 

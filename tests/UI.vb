@@ -7,7 +7,7 @@ Imports System.Threading
 ''' Runs each test on one thread with a Windows Forms message loop, as the program's own main
 ''' thread, so that forms, timers and the DHCP listeners' progress reports work as in the program.
 ''' The main window (the default instance that MyApplication shows) is shown first, in an empty
-''' folder, so that it is the one that holds UDP ports 67 and 68 for the whole run.
+''' folder. Under Mono each loaded FrmMain binds UDP 67 and 68 again, and the newest gets the packets.
 ''' </summary>
 Friend Module UI
     Private Context As SynchronizationContext
