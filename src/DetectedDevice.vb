@@ -45,10 +45,10 @@ Public Class DetectedDevice
 
     Private Sub tbCarton_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles tbCarton.KeyDown
         ' A scanner ends the label with Enter; an empty field records nothing.
-        Dim Label As String = tbCarton.Text.Trim
-        If e.KeyCode <> Keys.Enter OrElse Label.Length = 0 Then Exit Sub
+        Dim CartonLabel As String = tbCarton.Text.Trim
+        If e.KeyCode <> Keys.Enter OrElse CartonLabel.Length = 0 Then Exit Sub
         Dim ID As String = Common.LookupID(MAC)
-        Dim Matched As Boolean = String.Equals(Label, ID, StringComparison.OrdinalIgnoreCase)
+        Dim Matched As Boolean = String.Equals(CartonLabel, ID, StringComparison.OrdinalIgnoreCase)
         If Matched Then
             lblResult.ForeColor = Color.Green
             lblResult.Text = "Label matches"
@@ -56,7 +56,7 @@ Public Class DetectedDevice
             lblResult.ForeColor = Color.Red
             lblResult.Text = "WRONG LABEL"
         End If
-        Common.WriteToLog("Label scan MAC: " & MAC & " IP: " & IP & " Label: " & Label & " ID: " & ID & " Match: " & Matched)
+        Common.WriteToLog("Label scan MAC: " & MAC & " IP: " & IP & " Label: " & CartonLabel & " ID: " & ID & " Match: " & Matched)
     End Sub
 
     Private Sub btnRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemove.Click
