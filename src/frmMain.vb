@@ -9,7 +9,6 @@ Public Class FrmMain
         Public IP As String
     End Structure
 
-    Private Shared client As UdpClient
     Private Shared client2 As UdpClient
     Private Shared receivePoint As System.Net.IPEndPoint
     Private MACS As New List(Of String)
