@@ -7,7 +7,7 @@ Public Class ArpPing
         Dim Results() As String = New ArpScan().ResolveMac(tbIP.Text)
         rtbOut.Text = String.Join(vbCrLf, Results)
         ' Only a MAC found by SendARP has the dashed form; index 2 holds error text otherwise.
-        If Results.Length > 2 AndAlso System.Text.RegularExpressions.Regex.IsMatch(Results(2), "^[0-9A-F]{2}(-[0-9A-F]{2}){5}$") Then
+        If System.Text.RegularExpressions.Regex.IsMatch(Results(2), "^[0-9A-F]{2}(-[0-9A-F]{2}){5}$") Then
             Dim lease As New FrmMain.DHCP
             lease.IP = tbIP.Text.Trim
             lease.MAC = Results(2).Replace("-", ":")

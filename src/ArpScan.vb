@@ -67,9 +67,9 @@ Public Class ArpScan
             S = System.Net.IPAddress.Parse(Address)
             Return ResolveMac(S)
         Catch ex As Exception
-            ' An address that does not parse returns this two-element placeholder instead of
+            ' An address that does not parse returns this placeholder, with no host name, instead of
             ' throwing.
-            Return New String(1) {"0.0.0.0", "00:00:00:00:00:00"}
+            Return New String(2) {Nothing, "0.0.0.0", "00:00:00:00:00:00"}
         End Try
     End Function
     Public Function ResolveMac( _

@@ -22,7 +22,7 @@ Public Module Common
         MAC = MAC.Replace("-", "").Replace(":", "").Replace(" ", "").ToLower
 
         Dim Returnstring As String = ""
-        For s As Integer = 0 To MAC.Length - 1 Step 2
+        For s As Integer = 0 To MAC.Length - 2 Step 2
             If Returnstring.Length = 0 Then
                 Returnstring = MAC.Substring(s, 2)
             Else
@@ -105,6 +105,7 @@ Public Module Common
             ' ASCII decoding turns any byte above &H7F into "?".
             Reader = New System.IO.StreamReader(ResponseStream, System.Text.Encoding.ASCII)
             FinalPage = Reader.ReadToEnd
+            Reader.Close()
             Return FinalPage
         Catch wex As System.Net.WebException
             Try
@@ -112,7 +113,9 @@ Public Module Common
                 Dim Reader As System.IO.StreamReader
                 ResponseStream = wex.Response.GetResponseStream()
                 Reader = New System.IO.StreamReader(ResponseStream, System.Text.Encoding.ASCII)
-                Return Reader.ReadToEnd
+                Dim ErrorPage As String = Reader.ReadToEnd
+                Reader.Close()
+                Return ErrorPage
             Catch nrex As NullReferenceException
                 Return "Request Timed Out"
             Catch ex As Exception
@@ -307,7 +310,7 @@ Public Module Common
     End Function
 
     Public Function SaveTextToFile(ByVal strData As String, ByVal FullPath As String, _
-  Optional ByVal ErrInfo As String = "") As Boolean
+  Optional ByRef ErrInfo As String = "") As Boolean
         Dim bAns As Boolean = False
         Dim objReader As System.IO.StreamWriter
         Try

@@ -44,7 +44,7 @@ Public Class tcpTrace
     Private Function Connect(ByVal host As String, ByVal ttl As Byte, Optional ByVal port As Integer = 3400)
         Dim sock As Socket, sockEx As SocketException, ex As Exception
         Try
-            sock = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
+            sock = New Socket(red.AddressList(0).AddressFamily, SocketType.Stream, ProtocolType.Tcp)
             sock.Ttl = CShort(ttl)
             sock.ReceiveTimeout = 10
             sock.SendTimeout = 10
@@ -64,6 +64,8 @@ Public Class tcpTrace
         Catch ex
             rtbOut.AppendText("Exception: " & ex.Message & vbCrLf)
             Exit Try
+        Finally
+            If sock IsNot Nothing Then sock.Close()
         End Try
         Return False
     End Function

@@ -301,13 +301,14 @@ Public Class FrmMain
         If theHost IsNot Nothing Then
             Try
 
-                Dim t As New System.Net.Sockets.TcpClient()
-                t.Connect("www.google.com", 443)
-                If t.Connected Then
-                    rtbRED.SelectionColor = Color.Green
-                    rtbRED.AppendText("Connected to Internet." & vbNewLine)
-                    t.Close()
-                End If
+                Using t As New System.Net.Sockets.TcpClient()
+                    t.Connect("www.google.com", 443)
+                    If t.Connected Then
+                        rtbRED.SelectionColor = Color.Green
+                        rtbRED.AppendText("Connected to Internet." & vbNewLine)
+                        t.Close()
+                    End If
+                End Using
             Catch ex As Exception
                 rtbRED.SelectionColor = Color.Red
                 rtbRED.AppendText("UNABLE TO CONNECT TO THE INTERNET" & vbNewLine)
@@ -315,13 +316,14 @@ Public Class FrmMain
             End Try
             Try
 
-                Dim t As New System.Net.Sockets.TcpClient()
-                t.Connect(theHost.AddressList(0), 3400)
-                If t.Connected Then
-                    rtbRED.SelectionColor = Color.Green
-                    rtbRED.AppendText("Connected to provisioning server (port 3400)." & vbNewLine)
-                    t.Close()
-                End If
+                Using t As New System.Net.Sockets.TcpClient(theHost.AddressList(0).AddressFamily)
+                    t.Connect(theHost.AddressList(0), 3400)
+                    If t.Connected Then
+                        rtbRED.SelectionColor = Color.Green
+                        rtbRED.AppendText("Connected to provisioning server (port 3400)." & vbNewLine)
+                        t.Close()
+                    End If
+                End Using
             Catch ex As Exception
                 rtbRED.SelectionColor = Color.Red
                 rtbRED.AppendText("UNABLE TO CONNECT TO PROVISIONING SERVER" & vbNewLine)
@@ -469,13 +471,14 @@ Public Class FrmMain
     Private Function Connect(ByVal host As String, ByVal ttl As Byte, Optional ByVal port As Integer = 3400)
         Try
 
-            Dim socketForServer As New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
-            socketForServer.Ttl = ttl
-            socketForServer.ReceiveTimeout = 10
-            socketForServer.SendTimeout = 10
+            Using socketForServer As New Socket(red.AddressList(0).AddressFamily, SocketType.Stream, ProtocolType.Tcp)
+                socketForServer.Ttl = ttl
+                socketForServer.ReceiveTimeout = 10
+                socketForServer.SendTimeout = 10
 
-            socketForServer.Connect(red.AddressList(0), port)
-            Return socketForServer.Connected
+                socketForServer.Connect(red.AddressList(0), port)
+                Return socketForServer.Connected
+            End Using
         Catch e As SocketException
             Select Case e.ErrorCode
                 ' 10060 is the Winsock connect time-out; it gets no extra line because the caller

@@ -45,6 +45,7 @@ Public Class ArpTests
         Dim silent As String = scan.ResolveMac(TestHost.Silent)(2)
         Assert.NotEmpty(silent)
         Assert.Equal(scan.LastDllErrorInfo(67), silent)
+        Assert.Equal("00:00:00:00:00:00", scan.ResolveMac("not an address")(2))
     End Sub
 
     <Fact>

@@ -37,6 +37,7 @@ Public Class CommonTests
         Assert.Equal("00:1a:8c:01:79:93", Common.FormatMAC("00 1A 8C 01 79 93"))
         Assert.Equal("00:1a:2b:3c:4d:5e", Common.FormatMAC("001a2b3c4d5e6f708192a3b4"))
         Assert.Equal("??:??:??:??:??:??", Common.FormatMAC("001a2b3c"))
+        Assert.Equal("??:??:??:??:??:??", Common.FormatMAC("001a2b3c4d5"))
         Assert.Equal("", Common.FormatMAC(Nothing))
     End Sub
 

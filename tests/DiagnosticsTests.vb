@@ -12,11 +12,16 @@ Public Class DiagnosticsTests
         UI.Run(Sub()
                    Dim main As FrmMain = MainWindow
                    Dim server As New TcpListener(IPAddress.Loopback, 3400)
+                   Dim server6 As New TcpListener(IPAddress.IPv6Loopback, 3400)
                    server.Start()
+                   server6.Start()
                    Try
                        main.tbHost.Text = "localhost"
                        main.Button1.PerformClick()
                        Assert.Contains("Resolved host: localhost", main.rtbRED.Text)
+                       Assert.Contains("Connected to RED service on host (port 3400)", main.rtbRED.Text)
+                       main.tbHost.Text = "::1"
+                       main.Button1.PerformClick()
                        Assert.Contains("Connected to RED service on host (port 3400)", main.rtbRED.Text)
 
                        ' A name that does not resolve after a good one connects to nothing.
@@ -26,6 +31,7 @@ Public Class DiagnosticsTests
                        Assert.DoesNotContain("Connected", main.rtbRED.Text)
                    Finally
                        server.Stop()
+                       server6.Stop()
                    End Try
                    main.tbHost.Text = "localhost"
                    main.Button1.PerformClick()
@@ -40,12 +46,18 @@ Public Class DiagnosticsTests
                    main.btnTrace.PerformClick()
                    Dim trace As tcpTrace = Application.OpenForms.OfType(Of tcpTrace)().Single()
                    Dim server As New TcpListener(IPAddress.Loopback, 3400)
+                   Dim server6 As New TcpListener(IPAddress.IPv6Loopback, 3400)
                    server.Start()
+                   server6.Start()
                    Try
+                       trace.tbHost.Text = "::1"
+                       trace.btnTrace.PerformClick()
+                       Assert.Contains("Connect to provisioning server successfully.", trace.rtbOut.Text)
                        trace.tbHost.Text = "localhost"
                        trace.btnTrace.PerformClick()
                    Finally
                        server.Stop()
+                       server6.Stop()
                    End Try
                    Assert.Contains("Connected to host", trace.rtbOut.Text)
                    Assert.Contains("Connect to provisioning server successfully.", trace.rtbOut.Text)
