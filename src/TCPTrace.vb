@@ -22,8 +22,7 @@ Public Class tcpTrace
             ' Sent as the TTL; CByte fails above 255.
             Dim count As Integer = 255
 
-            Dim conStatus As Object = Connect(tbHost.Text, CByte(count))
-            If CBool(conStatus) = True Then
+            If Connect(tbHost.Text, CByte(count)) Then
                 rtbOut.AppendText(count & ": Connected to host" & vbCrLf)
                 isConnected = True
             Else
@@ -41,29 +40,27 @@ Public Class tcpTrace
         End If
         btnTrace.Enabled = True
     End Sub
-    Private Function Connect(ByVal host As String, ByVal ttl As Byte, Optional ByVal port As Integer = 3400)
-        Dim sock As Socket, sockEx As SocketException, ex As Exception
+    Private Function Connect(ByVal host As String, ByVal ttl As Byte, Optional ByVal port As Integer = 3400) As Boolean
+        Dim sock As Socket = Nothing
         Try
             sock = New Socket(red.AddressList(0).AddressFamily, SocketType.Stream, ProtocolType.Tcp)
-            sock.Ttl = CShort(ttl)
+            sock.Ttl = ttl
             sock.ReceiveTimeout = 10
             sock.SendTimeout = 10
             ' Connects to the address already resolved into red, not to the host argument, so red
             ' must be set before Connect is called.
             sock.Connect(red.AddressList(0), port)
-            Return sock.Connected()
-        Catch sockEx
+            Return sock.Connected
+        Catch sockEx As SocketException
             Select Case sockEx.ErrorCode
                 ' Winsock 10060 is a connection timeout; it returns False without writing a
                 ' message.
                 Case 10060
-                    Exit Try
                 Case Else
                     rtbOut.AppendText("Socket Exception " & sockEx.ErrorCode & ": " & sockEx.Message & vbCrLf)
             End Select
-        Catch ex
+        Catch ex As Exception
             rtbOut.AppendText("Exception: " & ex.Message & vbCrLf)
-            Exit Try
         Finally
             If sock IsNot Nothing Then sock.Close()
         End Try
