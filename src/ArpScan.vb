@@ -39,23 +39,18 @@ Public Class ArpScan
         ' Take the error code from the previous call to a DLL and
         ' figure out what it means...
         Dim ErrMessage As String = Space(200)
-        Dim Dwf As Int32 = FormatMessageFlags.FORMAT_MESSAGE_FROM_SYSTEM
-        Dim NullInt32 As Int32 = CInt(0)
-        Dim HexE As Int32 = ErrN
-        Dim LID As Int32 = Languages.LANG_NEUTRAL
-        ' Keep this equal to the 200 characters allocated for ErrMessage so FormatMessage is never
-        ' told the buffer is larger than it is.
-        Dim L As Int32 = 200
+        Dim NullInt32 As Int32 = 0
+        Dim L As Int32 = ErrMessage.Length
         Dim A As Int32 = 0
 
-        FormatMessage(Dwf, NullInt32, HexE, LID, ErrMessage, L, A)
+        FormatMessage(FormatMessageFlags.FORMAT_MESSAGE_FROM_SYSTEM, NullInt32, ErrN, Languages.LANG_NEUTRAL, ErrMessage, L, A)
 
         Return ErrMessage.Trim.Trim(ControlChars.NullChar).Trim(ControlChars.Lf).Trim(ControlChars.Cr)
     End Function
 
     Public Function ResolveMac( _
         ByVal Address As Long) As String()
-        Dim S As New System.Net.IPAddress(CLng(Address))
+        Dim S As New System.Net.IPAddress(Address)
         Return ResolveMac(S)
     End Function
 
@@ -145,7 +140,7 @@ Public Class ArpScan
 
     Public Enum Languages As Int16
         LANG_NEUTRAL = &H0
-        UBLANG_DEFAULT = 1
+        SUBLANG_DEFAULT = 1
     End Enum
 
 End Class
