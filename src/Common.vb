@@ -69,7 +69,6 @@ Public Module Common
     End Function
 
     Public Function GetPage(ByVal URL As String, Optional ByVal secure As Boolean = False, Optional ByVal Username As String = "", Optional ByVal Password As String = "") As String
-        Dim ShouldFail As Boolean = True
         ' Upgrading to https lowercases the whole URL, including its path.
         If URL.ToLower.StartsWith("http://") Then
             If secure = True Then URL = URL.ToLower.Replace("http://", "https://")
@@ -92,9 +91,7 @@ Public Module Common
             If Len(Username) > 0 Then
                 myRequest.Credentials = New NetworkCredential(Username, Password)
             End If
-            If ShouldFail = True Then
-                myRequest.Proxy = WebRequest.DefaultWebProxy
-            End If
+            myRequest.Proxy = WebRequest.DefaultWebProxy
 
             ' With no response at all, e.g. on a timeout, wex.Response is Nothing and the
             ' NullReferenceException below returns "Request Timed Out". Otherwise the server's
@@ -279,7 +276,7 @@ Public Module Common
     ''' </summary>
     Public Function GetPart(ByVal Bytes() As Byte, ByVal Position As Integer, _
         ByVal Length As Integer, Optional ByVal AsHex As Boolean = True) As String
-        Dim MAC As String = ""
+        Dim Part As String = ""
         Try
             Dim S As String
             For X As Integer = Position To Position + Length - 1
@@ -287,18 +284,18 @@ Public Module Common
                     S = Hex(Bytes(X))
                     If S.Length = 1 Then S = "0" & S
 
-                    If MAC.Length = 0 Then
-                        MAC += S
+                    If Part.Length = 0 Then
+                        Part += S
                     Else
-                        MAC += ":" & S
+                        Part += ":" & S
                     End If
                 Else
-                    S = Val(Bytes(X))
+                    S = Bytes(X).ToString
 
-                    If MAC.Length = 0 Then
-                        MAC += S
+                    If Part.Length = 0 Then
+                        Part += S
                     Else
-                        MAC += "." & S
+                        Part += "." & S
                     End If
                 End If
             Next
@@ -306,7 +303,7 @@ Public Module Common
             'Ignore
         End Try
 
-        Return MAC
+        Return Part
     End Function
 
     Public Function SaveTextToFile(ByVal strData As String, ByVal FullPath As String, _
