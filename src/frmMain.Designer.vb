@@ -48,7 +48,7 @@ Partial Class FrmMain
         Me.rtbRED = New System.Windows.Forms.RichTextBox
         Me.Panel4 = New System.Windows.Forms.Panel
         Me.tbHost = New System.Windows.Forms.TextBox
-        Me.Button1 = New System.Windows.Forms.Button
+        Me.btnGo = New System.Windows.Forms.Button
         Me.Label3 = New System.Windows.Forms.Label
         Me.Label2 = New System.Windows.Forms.Label
         Me.Label1 = New System.Windows.Forms.Label
@@ -220,7 +220,7 @@ Partial Class FrmMain
         'Panel4
         '
         Me.Panel4.Controls.Add(Me.tbHost)
-        Me.Panel4.Controls.Add(Me.Button1)
+        Me.Panel4.Controls.Add(Me.btnGo)
         Me.Panel4.Dock = System.Windows.Forms.DockStyle.Top
         Me.Panel4.Location = New System.Drawing.Point(0, 20)
         Me.Panel4.Name = "Panel4"
@@ -236,15 +236,15 @@ Partial Class FrmMain
         Me.tbHost.TabIndex = 0
         Me.tbHost.Text = "red.provisioning.example"
         '
-        'Button1
+        'btnGo
         '
-        Me.Button1.Dock = System.Windows.Forms.DockStyle.Right
-        Me.Button1.Location = New System.Drawing.Point(283, 0)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(75, 20)
-        Me.Button1.TabIndex = 1
-        Me.Button1.Text = "Go"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.btnGo.Dock = System.Windows.Forms.DockStyle.Right
+        Me.btnGo.Location = New System.Drawing.Point(283, 0)
+        Me.btnGo.Name = "btnGo"
+        Me.btnGo.Size = New System.Drawing.Size(75, 20)
+        Me.btnGo.TabIndex = 1
+        Me.btnGo.Text = "Go"
+        Me.btnGo.UseVisualStyleBackColor = True
         '
         'Label3
         '
@@ -337,7 +337,7 @@ Partial Class FrmMain
     Friend WithEvents pnlTrace As System.Windows.Forms.Panel
     Friend WithEvents Panel4 As System.Windows.Forms.Panel
     Friend WithEvents tbHost As System.Windows.Forms.TextBox
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents btnGo As System.Windows.Forms.Button
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents rtbRED As System.Windows.Forms.RichTextBox
     Friend WithEvents btnCopy As System.Windows.Forms.Button

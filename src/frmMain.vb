@@ -9,12 +9,11 @@ Public Class FrmMain
         Public IP As String
     End Structure
 
-    Private Shared client2 As UdpClient
     Private Shared receivePoint As System.Net.IPEndPoint
     Private MACS As New List(Of String)
     Private AllAsgs As Boolean = False
     Private FactoryMode As Boolean = False
-    Private f As tcpTrace = Nothing
+    Private traceWindow As tcpTrace = Nothing
 
     Private red As System.Net.IPHostEntry = Nothing
 
@@ -86,7 +85,6 @@ Public Class FrmMain
             ' Characters 9-10 are the fourth octet, e.g. "00:1A:8C:01:79:93" gives "01", which
             ' maps to RED 10.
             Dim hardwareId As String = mac.Substring(9, 2)
-            Dim detectAll As Boolean = Me.AllAsgs
             ' RED 10 ids are added whatever AllAsgs says; every other id needs AllAsgs, and ids
             ' not listed are dropped without a row.
             Select Case hardwareId
@@ -94,7 +92,7 @@ Public Class FrmMain
                     device = "RED 10"
                     AddMAC(dhcp, device)
                 Case Else
-                    If detectAll Then
+                    If AllAsgs Then
                         Select Case hardwareId
 
                             Case "10", "11", "12", "13", "14"
@@ -137,8 +135,6 @@ Public Class FrmMain
 
                     End If
             End Select
-        Else
-            Dim device As String = "Unknown"
         End If
 
     End Sub
@@ -172,7 +168,6 @@ Public Class FrmMain
             Try
 
 
-                Dim on_list As Boolean = False
                 Dim d As DetectedDevice
                 For Each d In pnlDetectedReds.Controls
 
@@ -180,7 +175,6 @@ Public Class FrmMain
                         d.Visible = True
                     End If
                     If d.MAC.ToLower = mac.ToLower Then
-                        on_list = True
                         If lease.IP <> "0.0.0.0" Then
                             d.IP = lease.IP
                         End If
@@ -198,12 +192,11 @@ Public Class FrmMain
     ''' never from the listener threads.
     ''' </summary>
     Private Sub Listen_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles bwListen67.ProgressChanged, bwListen68.ProgressChanged
-        Dim UserState As Object = e.UserState
         Dim d As DHCP
-        If UserState Is Nothing Then
+        If e.UserState Is Nothing Then
             d = New DHCP
         Else
-            d = CType(UserState, DHCP)
+            d = CType(e.UserState, DHCP)
         End If
         AddDevice(d)
     End Sub
@@ -420,10 +413,10 @@ Public Class FrmMain
         ' On the first click, or after the window was closed and disposed, Show throws and a new
         ' window is made.
         Try
-            f.Show()
+            traceWindow.Show()
         Catch ex As Exception
-            f = New tcpTrace
-            f.Show()
+            traceWindow = New tcpTrace
+            traceWindow.Show()
         End Try
     End Sub
 
@@ -436,7 +429,7 @@ Public Class FrmMain
         AddDevice(d)
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub btnGo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGo.Click
         ' Disabling the panel blocks a second click while the DNS lookups and connects run.
         pnlTrace.Enabled = False
         Try
@@ -468,7 +461,7 @@ Public Class FrmMain
         End If
         pnlTrace.Enabled = True
     End Sub
-    Private Function Connect(ByVal host As String, ByVal ttl As Byte, Optional ByVal port As Integer = 3400)
+    Private Function Connect(ByVal host As String, ByVal ttl As Byte, Optional ByVal port As Integer = 3400) As Boolean
         Try
 
             Using socketForServer As New Socket(red.AddressList(0).AddressFamily, SocketType.Stream, ProtocolType.Tcp)
@@ -496,7 +489,7 @@ Public Class FrmMain
 
     End Function
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCopy.Click
+    Private Sub btnCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCopy.Click
         ' Putting both plain text and RTF on the clipboard keeps the green and red lines where the
         ' target accepts RTF.
         Dim c As New DataObject()

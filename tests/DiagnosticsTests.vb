@@ -17,16 +17,16 @@ Public Class DiagnosticsTests
                    server6.Start()
                    Try
                        main.tbHost.Text = "localhost"
-                       main.Button1.PerformClick()
+                       main.btnGo.PerformClick()
                        Assert.Contains("Resolved host: localhost", main.rtbRED.Text)
                        Assert.Contains("Connected to RED service on host (port 3400)", main.rtbRED.Text)
                        main.tbHost.Text = "::1"
-                       main.Button1.PerformClick()
+                       main.btnGo.PerformClick()
                        Assert.Contains("Connected to RED service on host (port 3400)", main.rtbRED.Text)
 
                        ' A name that does not resolve after a good one connects to nothing.
                        main.tbHost.Text = "no-such-host.invalid"
-                       main.Button1.PerformClick()
+                       main.btnGo.PerformClick()
                        Assert.Contains("Unable to resolve hostname.", main.rtbRED.Text)
                        Assert.DoesNotContain("Connected", main.rtbRED.Text)
                    Finally
@@ -34,7 +34,7 @@ Public Class DiagnosticsTests
                        server6.Stop()
                    End Try
                    main.tbHost.Text = "localhost"
-                   main.Button1.PerformClick()
+                   main.btnGo.PerformClick()
                    Assert.Contains("Unable to Connect to RED service on host. (port 3400)", main.rtbRED.Text)
                End Sub)
     End Sub
